@@ -1,0 +1,1044 @@
+using DTCalComm.My;
+using Microsoft.VisualBasic;
+using Microsoft.VisualBasic.CompilerServices;
+using System;
+using System.ComponentModel;
+using System.IO.Ports;
+using System.Linq;
+using System.Runtime.CompilerServices;
+
+namespace DTCalComm
+{
+    public class DTCalComm
+    {
+        public struct My_Types_Generator
+        {
+            public float CurrentVal;
+            public string CommPortName;
+            public int DataType;
+            public int TypeIndex;
+            public float Setpoint1;
+            public float CurrentSetpoint1;
+            public float Setpoint2;
+            public float CurrentSetpoint2;
+        }
+
+        public My_Types_Generator GenDevice = new My_Types_Generator();
+
+        public struct My_Types_Reference
+        {
+            public float CurrentVal;
+            public float CurrentValTemp;
+            public string CommPortName;
+            public System.DateTime TimeStamp;
+            public int DataType;
+            public int TypeIndex;
+            public bool blnIsGenerator;
+        }
+
+        public My_Types_Reference RefDevice = new My_Types_Reference();
+        [AccessedThroughProperty("CalComm")]
+        private System.IO.Ports.SerialPort _CalComm;
+
+        internal virtual System.IO.Ports.SerialPort CalComm
+        {
+            [System.Diagnostics.DebuggerNonUserCode]
+            get
+            {
+                return _CalComm;
+            }
+
+            [MethodImpl(MethodImplOptions.Synchronized)]
+            [System.Diagnostics.DebuggerNonUserCode]
+            set
+            {
+                _CalComm = value;
+            }
+        }
+
+        public DTCalComm() : base()
+        {
+            CalComm = new System.IO.Ports.SerialPort();
+        }
+
+        private int commHart1502()
+        {
+            int GetRefHart1502 = default;
+            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+
+            try
+            {
+                GetRefHart1502 = 1;
+                if (CalComm.BaudRate != 2400 | !CalComm.IsOpen)
+                {
+                    CalComm.Close();
+                    CalComm.BaudRate = 2400;
+                    CalComm.Parity = Parity.None;
+                    CalComm.DataBits = 8;
+                    CalComm.StopBits = StopBits.One;
+                    CalComm.Open();
+                }
+
+                if (!CalComm.IsOpen)
+                {
+                    GetRefHart1502 = 1;
+                    return GetRefHart1502;
+                }
+
+                GetRefHart1502 = 2;
+                CalComm.RtsEnable = true;
+                double DetectedSecs;
+                string RetStr;
+                string TestStr;
+                RetStr = "";
+                TestStr = "";
+                CalComm.DiscardInBuffer();
+                CalComm.Write("T" + (char)13);
+                DetectedSecs = Microsoft.VisualBasic.DateAndTime.Timer;
+
+
+                do
+                {
+                    double arg22 = 0.05;
+                    this.CommPauser(ref arg22);
+                    if ((CalComm.BytesToRead > 12))
+                    {
+                        break;
+                    }
+
+                    if ((Math.Abs((DetectedSecs - Microsoft.VisualBasic.DateAndTime.Timer)) > 0.6))
+                    {
+                        break;
+                    }
+                }
+                while (true);
+                RetStr = CalComm.ReadExisting();
+                if ((RetStr.Length > 12))
+                {
+                    RefDevice.CurrentVal = (float)(Microsoft.VisualBasic.Conversion.Val(Strings.Trim(RetStr.Substring(2))));
+                    GetRefHart1502 = 0;
+                    if (RetStr.Contains("F"))
+                    {
+                        RefDevice.CurrentVal = (float)((RefDevice.CurrentVal - 32f) / 1.8);
+                    }
+
+                    if (RetStr.Contains("K"))
+                    {
+                        RefDevice.CurrentVal = (float)(RefDevice.CurrentVal - 273.15);
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
+                string strError;
+                strError = Microsoft.VisualBasic.Information.Err().Description;
+                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+            }
+
+            return GetRefHart1502;
+        }
+
+        private int GetRefThunderScientific2500(bool blnGetSetpoint)
+        {
+            string StrIn;
+            int GetRef2500 = 1;
+            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+
+            try
+            {
+                int lenInput = 0;
+                if (Strings.StrComp(RefDevice.CommPortName, CalComm.PortName, Microsoft.VisualBasic.CompareMethod.Binary) != 0 | !CalComm.IsOpen | CalComm.BaudRate != 2400)
+                {
+                    if (CalComm.IsOpen)
+                    {
+                        CalComm.Close();
+                    }
+
+                    CalComm.PortName = RefDevice.CommPortName;
+                    CalComm.BaudRate = 2400;
+                    CalComm.Parity = Parity.None;
+                    CalComm.DataBits = 8;
+                    CalComm.StopBits = StopBits.One;
+                    CalComm.RtsEnable = true;
+                    CalComm.Open();
+                }
+
+                if (!CalComm.IsOpen)
+                {
+                    return GetRef2500;
+                }
+
+                GetRef2500 = 2;
+                CalComm.DiscardInBuffer();
+                CalComm.Write("?" + (char)13);
+                double intTimeDelay = 1.5D;
+                this.CommPauser(ref intTimeDelay);
+                StrIn = CalComm.ReadExisting();
+                if ((StrIn.Length > 1))
+                {
+                    string dummy;
+                    dummy = ParseCSV(ref StrIn);
+                    RefDevice.CurrentVal = (float)Microsoft.VisualBasic.Conversion.Val(ParseCSV(ref StrIn));
+                    dummy = ParseCSV(ref StrIn);
+                    dummy = ParseCSV(ref StrIn);
+                    dummy = ParseCSV(ref StrIn);
+                    RefDevice.CurrentValTemp = (float)Microsoft.VisualBasic.Conversion.Val(ParseCSV(ref StrIn));
+                    dummy = ParseCSV(ref StrIn);
+                }
+
+                CalComm.Write("?SP" + (char)13);
+                intTimeDelay = 1.5D;
+                this.CommPauser(ref intTimeDelay);
+                StrIn = CalComm.ReadExisting();
+                if (Strings.StrComp(StrIn, "", Microsoft.VisualBasic.CompareMethod.Binary) != 0)
+                {
+                    string dummy;
+                    dummy = ParseCSV(ref StrIn);
+                    GenDevice.CurrentSetpoint1 = Conversions.ToSingle(ParseCSV(ref StrIn));
+                    dummy = ParseCSV(ref StrIn);
+                    GenDevice.CurrentSetpoint2 = Conversions.ToSingle(ParseCSV(ref StrIn));
+                    dummy = ParseCSV(ref StrIn);
+                }
+
+                GetRef2500 = 0;
+            }
+            catch (Exception ex)
+            {
+                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
+                string strError;
+                strError = Microsoft.VisualBasic.Information.Err().Description;
+                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+            }
+
+            return GetRef2500;
+        }
+
+        /// <summary>
+        /// Parse the input string and delimit at the CSV token, returning the first element and remove it from inputstring.
+        /// </summary>
+        /// <param name="InputString"></param>
+        /// <returns></returns>
+        private string ParseCSV(ref string InputString)
+        {
+            int p;
+            int lenInput;
+            string RetVal;
+            p = InputString.IndexOf(",");
+            lenInput = InputString.Length;
+            if ((p < 0))
+            {
+                RetVal = InputString;
+                InputString = "";
+            }
+            else
+            {
+                RetVal = Strings.Trim(InputString.Substring(0, p));
+                InputString = Strings.Trim(InputString.Substring((p + 1)));
+            }
+
+            return RetVal;
+        }
+
+        private int commSmartProbe()
+        {
+            int GetRefSmartProbe = 1;
+            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+
+            try
+            {
+                GetRefSmartProbe = 1;
+                if (CalComm.BaudRate != 9600 | !CalComm.IsOpen)
+                {
+                    CalComm.Close();
+                    CalComm.BaudRate = 9600;
+                    CalComm.Parity = Parity.None;
+                    CalComm.DataBits = 8;
+                    CalComm.StopBits = StopBits.Two;
+                    CalComm.Handshake = Handshake.None;
+                    CalComm.Open();
+                }
+
+                if (!CalComm.IsOpen)
+                {
+                    GetRefSmartProbe = 1;
+                    return GetRefSmartProbe;
+                }
+
+                GetRefSmartProbe = 2;
+                CalComm.RtsEnable = true;
+                CalComm.RtsEnable = true;
+                CalComm.DtrEnable = true;
+                string RetStr;
+                RetStr = "";
+                CalComm.DiscardInBuffer();
+                CalComm.RtsEnable = true;
+                CalComm.DtrEnable = true;
+                CalComm.Write("#01VC" + (char)13);
+                double DetectedSecs;
+                DetectedSecs = Microsoft.VisualBasic.DateAndTime.Timer;
+                double intTimeDelay;
+
+
+                do
+                {
+                    intTimeDelay = 0.05D;
+                    this.CommPauser(ref intTimeDelay);
+                    if ((CalComm.BytesToRead > 8))
+                    {
+                        break;
+                    }
+
+                    if ((Math.Abs((DetectedSecs - Microsoft.VisualBasic.DateAndTime.Timer)) > 0.5))
+                    {
+                        break;
+                    }
+                }
+                while (true);
+                intTimeDelay = 0.05D;
+                this.CommPauser(ref intTimeDelay);
+                RetStr = CalComm.ReadExisting();
+                if ((RetStr.Length > 10))
+                {
+                    RefDevice.CurrentVal = (float)(Microsoft.VisualBasic.Conversion.Val(RetStr.Substring(4)));
+                    GetRefSmartProbe = 0;
+                }
+            }
+            catch (Exception ex)
+            {
+                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
+                string strError;
+                strError = Microsoft.VisualBasic.Information.Err().Description;
+                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+            }
+
+            return GetRefSmartProbe;
+        }
+
+        private int commSTS_Stik()
+        {
+            int BaudRate;
+            int commSTS_IEEE488;
+            commSTS_IEEE488 = 1;
+            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+
+            try
+            {
+                commSTS_IEEE488 = 1;
+                BaudRate = 9600;
+                if (RefDevice.TypeIndex == 9)
+                {
+                    {
+                        BaudRate = 2400;
+                    }
+                }
+
+                if (CalComm.BaudRate != BaudRate | !CalComm.IsOpen)
+                {
+                    CalComm.Close();
+                    CalComm.BaudRate = BaudRate;
+                    CalComm.Parity = Parity.None;
+                    CalComm.DataBits = 8;
+                    CalComm.StopBits = StopBits.One;
+                    CalComm.Handshake = Handshake.XOnXOff;
+                    CalComm.Open();
+                }
+
+                if (!CalComm.IsOpen)
+                {
+                    commSTS_IEEE488 = 1;
+                    return commSTS_IEEE488;
+                }
+
+                commSTS_IEEE488 = 2;
+                CalComm.RtsEnable = true;
+                CalComm.DtrEnable = false;
+                string RetStr;
+                RetStr = "";
+                CalComm.DiscardInBuffer();
+                CalComm.Write("FETC?" + (char)10 + (char)13);
+                double DetectedSecs;
+                DetectedSecs = Microsoft.VisualBasic.DateAndTime.Timer;
+                double intTimeDelay;
+
+
+                do
+                {
+                    intTimeDelay = 0.05D;
+                    this.CommPauser(ref intTimeDelay);
+                    if ((CalComm.BytesToRead > 2))
+                    {
+                        break;
+                    }
+
+                    if ((Math.Abs((DetectedSecs - Microsoft.VisualBasic.DateAndTime.Timer)) > 0.6))
+                    {
+                        break;
+                    }
+                }
+                while (true);
+                intTimeDelay = 0.05D;
+                this.CommPauser(ref intTimeDelay);
+                RetStr = CalComm.ReadExisting();
+                RetStr = Strings.Trim(RetStr);
+                if (Strings.StrComp(RetStr, "FETC?", Microsoft.VisualBasic.CompareMethod.Binary) == 0)
+                {
+                    RetStr = "";
+                }
+
+                if (RetStr.Length > 1)
+                {
+                    RefDevice.CurrentVal = (float)(Microsoft.VisualBasic.Conversion.Val(Strings.Trim(RetStr)));
+                    commSTS_IEEE488 = 0;
+                }
+            }
+            catch (Exception ex)
+            {
+                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
+                string strError;
+                strError = Microsoft.VisualBasic.Information.Err().Description;
+                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+            }
+
+            return commSTS_IEEE488;
+        }
+
+        private int commFluke8192(bool blnGetSetpoint)
+        {
+            int GetGenHTR400;
+            GetGenHTR400 = commLTR140(blnGetSetpoint);
+            return GetGenHTR400;
+        }
+
+        private int commHartBath(bool blnGetSetpoint)
+        {
+            int GetGenHTR400;
+            GetGenHTR400 = commLTR140(blnGetSetpoint);
+            return GetGenHTR400;
+        }
+
+        private int commHTR400(bool blnGetSetpoint)
+        {
+            int commHTR400_Ret;
+            commHTR400_Ret = commLTR140(blnGetSetpoint);
+            return commHTR400_Ret;
+        }
+
+        private int commLTR140(bool blnGetSetpoint)
+        {
+            int GetGen = default;
+            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+
+            try
+            {
+                GetGen = 1;
+                if (CalComm.BaudRate != 2400 | !CalComm.IsOpen)
+                {
+                    CalComm.Close();
+                    CalComm.BaudRate = 2400;
+                    CalComm.Parity = Parity.None;
+                    CalComm.DataBits = 8;
+                    CalComm.StopBits = StopBits.One;
+                    CalComm.Open();
+                }
+
+                CalComm.RtsEnable = false;
+                CalComm.DtrEnable = true;
+                if (!CalComm.IsOpen)
+                {
+                    GetGen = 1;
+                    return GetGen;
+                }
+
+                GetGen = 2;
+                double DetectedSecs;
+                string RetStr;
+                string TestStr;
+                string TestPortName;
+                TestPortName = CalComm.PortName;
+                RetStr = "";
+                TestStr = "";
+                CalComm.DiscardInBuffer();
+                CalComm.RtsEnable = false;
+                CalComm.DtrEnable = true;
+                double intTimeDelay = 0.1D;
+                this.CommPauser(ref intTimeDelay);
+                if (blnGetSetpoint)
+                {
+                    CalComm.Write("S" + (char)13);
+                    DetectedSecs = Microsoft.VisualBasic.DateAndTime.Timer;
+                    do
+                    {
+                        intTimeDelay = 0.05D;
+                        this.CommPauser(ref intTimeDelay);
+                        if ((CalComm.BytesToRead > 10))
+                        {
+                            break;
+                        }
+
+                        if ((Math.Abs((DetectedSecs - Microsoft.VisualBasic.DateAndTime.Timer)) > 1.5D))
+                        {
+                            break;
+                        }
+                    }
+                    while (true);
+                    intTimeDelay = 0.1D;
+                    this.CommPauser(ref intTimeDelay);
+                    RetStr = CalComm.ReadExisting();
+                    if ((RetStr.Length > 10))
+                    {
+                        if (RetStr.StartsWith("set:"))
+                        {
+                            TestStr = RetStr.Substring(4);
+                            TestStr = Strings.Trim(TestStr);
+                            if (TestStr.Contains(" "))
+                            {
+                                TestStr = TestStr.Split(new char[] { ' ' })[0];
+                            }
+
+                            GenDevice.CurrentSetpoint1 = (float)Microsoft.VisualBasic.Conversion.Val(TestStr);
+                            GetGen = 0;
+                        }
+                    }
+                }
+                else
+                {
+                    CalComm.Write("T" + (char)13);
+                    DetectedSecs = Microsoft.VisualBasic.DateAndTime.Timer;
+                    do
+                    {
+                        intTimeDelay = 0.05D;
+                        this.CommPauser(ref intTimeDelay);
+                        if ((CalComm.BytesToRead > 8))
+                        {
+                            break;
+                        }
+
+                        if ((Math.Abs((DetectedSecs - Microsoft.VisualBasic.DateAndTime.Timer)) > 1.5D))
+                        {
+                            break;
+                        }
+                    }
+                    while (true);
+                    intTimeDelay = 0.1D;
+                    this.CommPauser(ref intTimeDelay);
+                    RetStr = CalComm.ReadExisting();
+
+                    if ((RetStr.Length > 8))
+                    {
+                        if (RetStr.StartsWith("t:"))
+                        {
+                            GenDevice.CurrentVal = (float)(Microsoft.VisualBasic.Conversion.Val(Strings.Trim(RetStr.Substring(2))));
+                            if (RetStr.Contains("F"))
+                            {
+                                GenDevice.CurrentVal = (float)((GenDevice.CurrentVal - 32f) / 1.8);
+                            }
+
+                            if (RetStr.Contains("K"))
+                            {
+                                GenDevice.CurrentVal = (float)(GenDevice.CurrentVal - 273.15);
+                            }
+
+                            if (GenDevice.TypeIndex == RefDevice.TypeIndex | RefDevice.blnIsGenerator)
+                            {
+                                RefDevice.CurrentVal = GenDevice.CurrentVal;
+                            }
+
+                            GetGen = 0;
+                        }
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
+                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+            }
+
+            return GetGen;
+        }
+
+        /// <summary>Close the comm port</summary>
+        public void CalCommPortClose()
+        {
+            if (CalComm.IsOpen)
+            {
+                CalComm.Close();
+            }
+        }
+
+        public int SetSetpoint()
+        {
+            int SetSetpoint = -1;
+            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+
+            try
+            {
+                if (Strings.StrComp(GenDevice.CommPortName, CalComm.PortName, Microsoft.VisualBasic.CompareMethod.Binary) != 0)
+                {
+                    if (CalComm.IsOpen)
+                    {
+                        CalComm.Close();
+                    }
+
+                    CalComm.PortName = GenDevice.CommPortName;
+                }
+
+                switch (GenDevice.TypeIndex)
+                {
+                    case 0:
+                        {
+                            SetSetpoint = SetGenLTR140();
+                            break;
+                        }
+
+                    case 1:
+                        {
+                            SetSetpoint = SetGenHTR400();
+                            break;
+                        }
+
+                    case 2:
+                        {
+                            SetSetpoint = SetGenFluke8192();
+                            break;
+                        }
+
+                    case 3:
+                        {
+                            SetSetpoint = SetGenHartBath();
+                            break;
+                        }
+
+                    case 4:
+                        {
+                            SetSetpoint = SetGenThunderScientific2500();
+                            break;
+                        }
+
+                    default:
+                        {
+                            SetSetpoint = -1;
+                            break;
+                        }
+                }
+            }
+            catch (Exception ex)
+            {
+                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
+                string strError;
+                strError = Microsoft.VisualBasic.Information.Err().Description;
+                SetSetpoint = 2;
+                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+            }
+
+            return SetSetpoint;
+        }
+
+        private int SetGenThunderScientific2500()
+        {
+            string TStr;
+            int SetGenThunderScientific2500 = 1;
+            if (CalComm.BaudRate != 2400)
+            {
+                CalComm.Close();
+                CalComm.BaudRate = 2400;
+                CalComm.Parity = Parity.None;
+                CalComm.DataBits = 8;
+                CalComm.StopBits = StopBits.One;
+                CalComm.RtsEnable = true;
+                CalComm.Open();
+            }
+            else if (!CalComm.IsOpen)
+            {
+                CalComm.Open();
+            }
+
+            CalComm.DiscardInBuffer();
+            TStr = Strings.Format(GenDevice.Setpoint1, "##0.0");
+            if (TStr.Contains(","))
+            {
+                TStr = TStr.Replace(",", ".");
+            }
+
+            CalComm.Write("R2=" + Strings.Trim(TStr) + (char)13);
+            double intTimeDelay = 1.5D;
+            this.CommPauser(ref intTimeDelay);
+            CalComm.DiscardInBuffer();
+            SetGenThunderScientific2500 = 0;
+            return SetGenThunderScientific2500;
+        }
+
+        private int SetGenFluke8192()
+        {
+            int SetGenHTR400;
+            SetGenHTR400 = SetGenLTR140();
+            return SetGenHTR400;
+        }
+
+        private int SetGenHartBath()
+        {
+            int SetGenHTR400;
+            SetGenHTR400 = SetGenLTR140();
+            return SetGenHTR400;
+        }
+
+        private int SetGenHTR400()
+        {
+            int SetGenHTR400;
+            SetGenHTR400 = SetGenLTR140();
+            return SetGenHTR400;
+        }
+
+        private int SetGenLTR140()
+        {
+            int SetGenLTR140 = default;
+            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+
+            try
+            {
+                SetGenLTR140 = 1;
+                if (CalComm.BaudRate != 2400 | !CalComm.IsOpen)
+                {
+                    CalComm.Close();
+                    CalComm.BaudRate = 2400;
+                    CalComm.Parity = Parity.None;
+                    CalComm.DataBits = 8;
+                    CalComm.StopBits = StopBits.One;
+                    CalComm.RtsEnable = true;
+                    CalComm.Open();
+                }
+
+                if (!CalComm.IsOpen)
+                {
+                    SetGenLTR140 = 2;
+                    return SetGenLTR140;
+                }
+
+                SetGenLTR140 = 0;
+                CalComm.DiscardInBuffer();
+                CalComm.RtsEnable = false; // clear command mode pin
+                CalComm.DtrEnable = true;
+                double intTimeDelay = 0.1D;
+                this.CommPauser(ref intTimeDelay);
+                string TStr;
+                TStr = Strings.Format(GenDevice.Setpoint1, "##0.00");
+                if (TStr.Contains(","))
+                {
+                    TStr = TStr.Replace(",", ".");
+                }
+
+                CalComm.Write("S=" + TStr + (char)13);
+                intTimeDelay = 0.2D;
+                this.CommPauser(ref intTimeDelay);
+
+                CalComm.Write("S=" + TStr + (char)13);
+                intTimeDelay = 0.2D;
+                this.CommPauser(ref intTimeDelay);
+            }
+            catch (Exception ex)
+            {
+                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
+                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+            }
+
+            return SetGenLTR140;
+        }
+
+        public int GetSetpoint()
+        {
+            int GetSetpoint = -1;
+            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+
+            try
+            {
+                GenDevice.CurrentVal = -9999f;
+                if (Strings.StrComp(GenDevice.CommPortName, CalComm.PortName, Microsoft.VisualBasic.CompareMethod.Binary) != 0)
+                {
+                    if (CalComm.IsOpen)
+                    {
+                        CalComm.Close();
+                    }
+
+                    CalComm.PortName = GenDevice.CommPortName;
+                    CalComm.BaudRate = 2400;
+                    CalComm.Parity = Parity.None;
+                    CalComm.DataBits = 8;
+                    CalComm.StopBits = StopBits.One;
+                    CalComm.RtsEnable = true;
+                    CalComm.Open();
+                }
+                else if (!CalComm.IsOpen)
+                {
+                    CalComm.Open();
+                }
+
+                if (!CalComm.IsOpen)
+                {
+                    GetSetpoint = 1;
+                    return GetSetpoint;
+                }
+
+                GetSetpoint = 2;
+                switch (GenDevice.TypeIndex)
+                {
+                    case 0:
+                        {
+                            GetSetpoint = commLTR140(true);
+                            break;
+                        }
+
+                    case 1:
+                        {
+                            GetSetpoint = commHTR400(true);
+                            break;
+                        }
+
+                    case 2:
+                        {
+                            GetSetpoint = commFluke8192(true);
+                            break;
+                        }
+
+                    case 3:
+                        {
+                            GetSetpoint = commHartBath(true);
+                            break;
+                        }
+
+                    case 4:
+                        {
+                            GetSetpoint = GetRefThunderScientific2500(true);
+                            break;
+                        }
+
+                    default:
+                        {
+                            GetSetpoint = -1;
+                            break;
+                        }
+                }
+            }
+            catch (Exception ex)
+            {
+                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
+                GetSetpoint = 2;
+                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+            }
+
+            return GetSetpoint;
+        }
+
+        private void CommPauser(ref double RestSeconds)
+        {
+            double Start1;
+            Start1 = Microsoft.VisualBasic.DateAndTime.Timer;
+            do
+            {
+            }
+            while ((Math.Abs((Microsoft.VisualBasic.DateAndTime.Timer - Start1)) < RestSeconds));
+        }
+
+        public string[] GetGenDeviceNames()
+        {
+            var TStr = new string[5];
+            TStr[0] = "LTR-140";
+            TStr[1] = "HTR-400";
+            TStr[2] = "Fluke 8192";
+            TStr[3] = "Hart Bath";
+            TStr[4] = "TS-2500 RH";
+            return TStr;
+        }
+
+        public string[] GetRefDeviceNames()
+        {
+            var TStr = new string[10];
+            TStr[0] = "Hart 1500 Series";
+            TStr[1] = "IRTD-400";
+            TStr[2] = "LTR-140";
+            TStr[3] = "HTR-400";
+            TStr[4] = "Fluke 8192";
+            TStr[5] = "Hart Bath";
+            TStr[6] = "TS-2500";
+            TStr[7] = "Mesa 801 Reference";
+            TStr[8] = "Temp. IEEE 488.2 @ 9600";
+            TStr[9] = "Temp. IEEE 488.2 @ 2400";
+            RefDevice.CommPortName = "DT CalComm 1.2";
+            return TStr;
+        }
+
+        public int GetReference()
+        {
+            int TypeIndex;
+            int dummy = -1;
+            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+
+            try
+            {
+                RefDevice.CurrentVal = -9999f;
+                if (Strings.StrComp(RefDevice.CommPortName, CalComm.PortName, Microsoft.VisualBasic.CompareMethod.Binary) != 0)
+                {
+                    if (CalComm.IsOpen)
+                    {
+                        CalComm.Close();
+                    }
+
+                    CalComm.PortName = RefDevice.CommPortName;
+                }
+
+                TypeIndex = RefDevice.TypeIndex;
+                switch (TypeIndex)
+                {
+                    case 0:
+                        {
+                            dummy = commHart1502();
+                            break;
+                        }
+
+                    case 1:
+                        {
+                            dummy = commSmartProbe();
+                            break;
+                        }
+
+                    case 2:
+                        {
+                            dummy = commLTR140(false);
+                            break;
+                        }
+
+                    case 3:
+                        {
+                            dummy = commHTR400(false);
+                            break;
+                        }
+
+                    case 4:
+                        {
+                            dummy = commFluke8192(false);
+                            break;
+                        }
+
+                    case 5:
+                        {
+                            dummy = commHartBath(false);
+                            break;
+                        }
+
+                    case 6:
+                        {
+                            dummy = GetRefThunderScientific2500(false);
+                            break;
+                        }
+
+                    case 7:
+                    case 8:
+                    case 9:
+                        {
+                            dummy = commSTS_Stik();
+                            break;
+                        }
+
+                    case 10:
+                        {
+                            dummy = 0;
+                            RefDevice.CurrentVal = 0.0f;
+                            break;
+                        }
+
+                    case 11:
+                        {
+                            break;
+                        }
+
+                    default:
+                        {
+                            dummy = -1;
+                            break;
+                        }
+                }
+            }
+            catch (Exception ex)
+            {
+                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
+                dummy = 2;
+                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+            }
+
+            return dummy;
+        }
+
+        public void GetRefDevDataType()
+        {
+            switch (RefDevice.TypeIndex)
+            {
+                case 0:
+                    {
+                        RefDevice.DataType = 1;
+                        RefDevice.blnIsGenerator = false;
+                        break;
+                    }
+
+                case 1:
+                    {
+                        RefDevice.DataType = 1;
+                        RefDevice.blnIsGenerator = false;
+                        break;
+                    }
+
+                case 2:
+                    {
+                        RefDevice.DataType = 1;
+                        RefDevice.blnIsGenerator = true;
+                        break;
+                    }
+
+                case 3:
+                    {
+                        RefDevice.DataType = 1;
+                        RefDevice.blnIsGenerator = true;
+                        break;
+                    }
+
+                case 4:
+                    {
+                        RefDevice.DataType = 1;
+                        RefDevice.blnIsGenerator = true;
+                        break;
+                    }
+
+                case 5:
+                    {
+                        RefDevice.DataType = 1;
+                        RefDevice.blnIsGenerator = true;
+                        break;
+                    }
+
+                case 6:
+                    {
+                        RefDevice.DataType = 2;
+                        GenDevice.TypeIndex = 4;
+                        RefDevice.blnIsGenerator = true;
+                        GenDevice.CommPortName = RefDevice.CommPortName;
+                        break;
+                    }
+
+                case 7:
+                case 8:
+                case 9:
+                    {
+                        RefDevice.DataType = 1;
+                        RefDevice.blnIsGenerator = false;
+                        break;
+                    }
+
+                default:
+                    {
+                        RefDevice.DataType = -1;
+                        RefDevice.blnIsGenerator = false;
+                        break;
+                    }
+            }
+        }
+    }
+}
