@@ -159,7 +159,7 @@ Partial Public Class DTCalc
             Case 13
                 JMC = CalcSteamSaturationPercent()
             Case 14, 15
-                JMC = CalcConveyorSpeed()
+                JMC = CalcConveyorSpeed(CalcType)
         End Select
 
         'Do we have a valid result
@@ -393,12 +393,11 @@ L2:
     End Function
 
     ''' <summary>
-    ''' Settings are read from CalcTypes(CurrentCalcType), the type last opened in axConfigureType,
-    ''' not from the CalcType passed to axExecuteCalc. The speed uses the span from the first row to
-    ''' the last row whose date is later than the first. Setting 0 is the length and setting 2
-    ''' selects per minute (0) or per second.
+    ''' Settings are read from CalcTypes(CalcType), the type passed to axExecuteCalc. The speed uses
+    ''' the span from the first row to the last row whose date is later than the first. Setting 0
+    ''' is the length and setting 2 selects per minute (0) or per second.
     ''' </summary>
-    Private Function CalcConveyorSpeed() As Integer
+    Private Function CalcConveyorSpeed(ByVal CalcType As Integer) As Integer
         Dim JMC As Integer = 1
         Dim intta As Single
         Dim FC As Integer
@@ -428,12 +427,12 @@ L2:
             ' Setting 2 equal to 0 means per minute, so the seconds are converted to minutes. For
             ' example, length 50 over 120 s gives 25 per minute, or about 0.417 per second when
             ' setting 2 is 1.
-            If CalcTypes(CurrentCalcType).sngValSettings(2) = 0 Then
+            If CalcTypes(CalcType).sngValSettings(2) = 0 Then
                 intta /= 60
             End If
 
             'sngValSettings(0) contains the length of the conveyor
-            FinalValue = CalcTypes(CurrentCalcType).sngValSettings(0) / intta
+            FinalValue = CalcTypes(CalcType).sngValSettings(0) / intta
         End If
 
         ' The function returns 0 whenever it completes, including when the speed is forced to 0.
@@ -795,8 +794,8 @@ L0:
     End Function
 
     Public Sub axSetTranslation(ByVal TA() As String)
-        ' Arrays with fewer than 17 entries are ignored.
-        If TA.Count < 17 Then Exit Sub
+        ' Arrays with fewer than 18 entries are ignored.
+        If TA.Count < 18 Then Exit Sub
         ButAccept.Text = TA(0)
         butCancel.Text = TA(1)              '"Cancel"
         lblReport.Text = TA(2)              '"Report Comment"
@@ -929,7 +928,7 @@ L0:
         CalcTypes(3).intOutputArrayCols = 1
         CalcTypes(3).intDataTypeCol1 = 1
         CalcTypes(3).intDataTypeCol2 = -1
-        CalcTypes(3).strSettings = "80|10|65|0|1|0|0"  'TX | Z | Thershold | Base 0=1min | 0=1second, Avgereage Method <>Then Trapezoidal
+        CalcTypes(3).strSettings = "80|10|65|1|1|0|0"  'TX | Z | Thershold | timebase 1 = 1 second | scientific notation | trapezoidal
         CalcTypes(3).blnShowOutputCols = False
         CalcTypes(3).blnOutputReplacesInputCol = False
         CalcTypes(3).blnSummaryIsValid = False
@@ -1323,11 +1322,11 @@ L0:
             CalcTypes(CurrentCalcType).blnShowOutputCols = True
             If chkDewPointIncludeInSummary.Checked Then
                 CalcTypes(CurrentCalcType).strSettings = "1"
-                CalcTypes(CurrentCalcType).sngValSettings(1) = 1
+                CalcTypes(CurrentCalcType).sngValSettings(0) = 1
                 CalcTypes(CurrentCalcType).blnSummaryIsValid = True
             Else
                 CalcTypes(CurrentCalcType).strSettings = "0"
-                CalcTypes(CurrentCalcType).sngValSettings(1) = 0
+                CalcTypes(CurrentCalcType).sngValSettings(0) = 0
                 CalcTypes(CurrentCalcType).blnSummaryIsValid = False
             End If
             SavestrSettingstoCalcsDB(CurrentCalcType)
@@ -1604,7 +1603,7 @@ L0:
                 PanelDewPoint.Left = 2
                 txtReportComment.ReadOnly = False
                 Me.Text = CalcTypes(CalcType).strDescription & " " & strTranslateCalculation
-                If CalcTypes(5).sngValSettings(0) = 1 Then
+                If CalcTypes(6).sngValSettings(0) = 1 Then
                     chkDewPointIncludeInSummary.Checked = True
                 Else
                     chkDewPointIncludeInSummary.Checked = False
