@@ -59,6 +59,8 @@ namespace DTCalComm
         public DTCalComm() : base()
         {
             CalComm = new System.IO.Ports.SerialPort();
+            // Mono's ReadExisting waits for a byte when none has come; the timeout ends that wait.
+            CalComm.ReadTimeout = 1;
         }
 
         private int commHart1502()
