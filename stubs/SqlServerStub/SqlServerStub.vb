@@ -204,11 +204,15 @@ Module SqlServerStub
             Return ErrorReply("Procedure " & proc & " is not served by the SQL stand-in", &HFE)
         End If
         Dim values As New List(Of SqliteParameter)
-        While r.BaseStream.Position < msg.Length
-            Dim name As String = Encoding.Unicode.GetString(r.ReadBytes(r.ReadByte() * 2))
-            r.ReadByte()                                            'status flags
-            values.Add(New SqliteParameter(name, If(ReadValue(r), DBNull.Value)))
-        End While
+        Try
+            While r.BaseStream.Position < msg.Length
+                Dim name As String = Encoding.Unicode.GetString(r.ReadBytes(r.ReadByte() * 2))
+                r.ReadByte()                                        'status flags
+                values.Add(New SqliteParameter(name, If(ReadValue(r), DBNull.Value)))
+            End While
+        Catch ex As NotSupportedException
+            Return ErrorReply(ex.Message, &HFE)
+        End Try
         Dim sql As String = CStr(values(0).Value)
         values.RemoveRange(0, Math.Min(2, values.Count))
         Return Execute(sql, values, &HFF)
