@@ -717,7 +717,7 @@ namespace DTCalComm
                     return SetGenLTR140;
                 }
 
-                SetGenLTR140 = 0;
+                SetGenLTR140 = 2;
                 CalComm.DiscardInBuffer();
                 CalComm.RtsEnable = false; // clear command mode pin
                 CalComm.DtrEnable = true;
@@ -737,6 +737,7 @@ namespace DTCalComm
                 CalComm.Write("S=" + TStr + (char)13);
                 intTimeDelay = 0.2D;
                 this.CommPauser(ref intTimeDelay);
+                SetGenLTR140 = 0;
             }
             catch (Exception ex)
             {
@@ -865,7 +866,6 @@ namespace DTCalComm
             TStr[7] = "Mesa 801 Reference";
             TStr[8] = "Temp. IEEE 488.2 @ 9600";
             TStr[9] = "Temp. IEEE 488.2 @ 2400";
-            RefDevice.CommPortName = "DT CalComm 1.2";
             return TStr;
         }
 

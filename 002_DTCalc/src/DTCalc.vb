@@ -126,7 +126,7 @@ Partial Public Class DTCalc
     ''' <remarks></remarks>
     Public Function axExecuteCalc(ByVal CalcType As Integer) As Integer
         ' Any runtime error in this function, or in a called calculation without its own handler,
-        ' jumps to L2 and returns JMC as it stood at that moment.
+        ' jumps to L2 and returns 1 (failed).
         On Error GoTo L2
         Dim JMC As Integer = 0
         'Init common outgoing variable
@@ -210,6 +210,7 @@ Partial Public Class DTCalc
             End If
         End If
 L2:
+        If Err.Number <> 0 Then JMC = 1
         Return JMC
     End Function
 
@@ -1931,11 +1932,11 @@ L0:
     ''' </param>
     ''' <remarks></remarks>
     Public Sub EnableCalc(ByVal CalcType As Integer, ByVal blnEnable As Boolean)
-        ' The in-memory flag changes first, and SQL errors are caught without any message.
+        ' The in-memory flag changes only once the database has taken it; SQL errors are caught
+        ' without any message.
         Dim CMD As SqlCommand
         Dim strSQl As String
         Dim SqlE As SqlException
-        CalcTypes(CalcType).blnIsEnabled = blnEnable
         Dim ControlTable As String = GetControl(CalcType, True, "")
         strSQl = "UPDATE Calculations Set IsEnabled = @IsEnabled, Control = @Control WHERE CalcType = @CalcType"
         CMD = New SqlCommand(strSQl, DTCalcSetupConnect)
@@ -1946,6 +1947,7 @@ L0:
             If DTCalcSetupConnect.State = ConnectionState.Closed Then DTCalcSetupConnect.Open()
 
             CMD.ExecuteNonQuery()
+            CalcTypes(CalcType).blnIsEnabled = blnEnable
 
         Catch SqlE
             strSQl = SqlE.Message

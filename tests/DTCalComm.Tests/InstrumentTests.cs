@@ -23,6 +23,7 @@ namespace DTCalComm.Tests
             using (var instrument = new Instrument(settings))
             {
                 var comm = Reference(instrument, typeIndex);
+                comm.GetRefDeviceNames();   // listing the devices keeps the port chosen
                 Assert.Equal(0, comm.GetReference());
                 Assert.Equal(expected, comm.RefDevice.CurrentVal, 3);
             }

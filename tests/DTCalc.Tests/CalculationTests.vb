@@ -16,6 +16,10 @@ Public Class CalculationTests
             Assert.Equal(expected(calcType), calc.FinalValue, 2)
             Assert.Equal(units(calcType), calc.strUnitOfMeasure)
         Next
+        ' A calculation that fails on its input, here no readings, says so.
+        Readings(calc, {})
+        Assert.Equal(1, calc.axExecuteCalc(0))
+        Assert.Equal(1, calc.axExecuteCalc(14))
     End Sub
 
     <Fact>
