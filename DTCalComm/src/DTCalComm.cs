@@ -66,8 +66,6 @@ namespace DTCalComm
         private int commHart1502()
         {
             int GetRefHart1502 = default;
-            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
-
             try
             {
                 GetRefHart1502 = 1;
@@ -101,8 +99,7 @@ namespace DTCalComm
 
                 do
                 {
-                    double arg22 = 0.05;
-                    this.CommPauser(ref arg22);
+                    this.CommPauser(0.05);
                     if ((CalComm.BytesToRead > 12))
                     {
                         break;
@@ -130,12 +127,8 @@ namespace DTCalComm
                     }
                 }
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
-                string strError;
-                strError = Microsoft.VisualBasic.Information.Err().Description;
-                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
             }
 
             return GetRefHart1502;
@@ -145,8 +138,6 @@ namespace DTCalComm
         {
             string StrIn;
             int GetRef2500 = 1;
-            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
-
             try
             {
                 int lenInput = 0;
@@ -174,8 +165,7 @@ namespace DTCalComm
                 GetRef2500 = 2;
                 CalComm.DiscardInBuffer();
                 CalComm.Write("?" + (char)13);
-                double intTimeDelay = 1.5D;
-                this.CommPauser(ref intTimeDelay);
+                this.CommPauser(1.5D);
                 StrIn = CalComm.ReadExisting();
                 if ((StrIn.Length > 1))
                 {
@@ -190,8 +180,7 @@ namespace DTCalComm
                 }
 
                 CalComm.Write("?SP" + (char)13);
-                intTimeDelay = 1.5D;
-                this.CommPauser(ref intTimeDelay);
+                this.CommPauser(1.5D);
                 StrIn = CalComm.ReadExisting();
                 if (Strings.StrComp(StrIn, "", Microsoft.VisualBasic.CompareMethod.Binary) != 0)
                 {
@@ -205,12 +194,8 @@ namespace DTCalComm
 
                 GetRef2500 = 0;
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
-                string strError;
-                strError = Microsoft.VisualBasic.Information.Err().Description;
-                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
             }
 
             return GetRef2500;
@@ -245,8 +230,6 @@ namespace DTCalComm
         private int commSmartProbe()
         {
             int GetRefSmartProbe = 1;
-            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
-
             try
             {
                 GetRefSmartProbe = 1;
@@ -279,13 +262,11 @@ namespace DTCalComm
                 CalComm.Write("#01VC" + (char)13);
                 double DetectedSecs;
                 DetectedSecs = Microsoft.VisualBasic.DateAndTime.Timer;
-                double intTimeDelay;
 
 
                 do
                 {
-                    intTimeDelay = 0.05D;
-                    this.CommPauser(ref intTimeDelay);
+                    this.CommPauser(0.05D);
                     if ((CalComm.BytesToRead > 8))
                     {
                         break;
@@ -297,8 +278,7 @@ namespace DTCalComm
                     }
                 }
                 while (true);
-                intTimeDelay = 0.05D;
-                this.CommPauser(ref intTimeDelay);
+                this.CommPauser(0.05D);
                 RetStr = CalComm.ReadExisting();
                 if ((RetStr.Length > 10))
                 {
@@ -306,12 +286,8 @@ namespace DTCalComm
                     GetRefSmartProbe = 0;
                 }
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
-                string strError;
-                strError = Microsoft.VisualBasic.Information.Err().Description;
-                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
             }
 
             return GetRefSmartProbe;
@@ -322,8 +298,6 @@ namespace DTCalComm
             int BaudRate;
             int commSTS_IEEE488;
             commSTS_IEEE488 = 1;
-            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
-
             try
             {
                 commSTS_IEEE488 = 1;
@@ -361,13 +335,11 @@ namespace DTCalComm
                 CalComm.Write("FETC?" + (char)10 + (char)13);
                 double DetectedSecs;
                 DetectedSecs = Microsoft.VisualBasic.DateAndTime.Timer;
-                double intTimeDelay;
 
 
                 do
                 {
-                    intTimeDelay = 0.05D;
-                    this.CommPauser(ref intTimeDelay);
+                    this.CommPauser(0.05D);
                     if ((CalComm.BytesToRead > 2))
                     {
                         break;
@@ -379,8 +351,7 @@ namespace DTCalComm
                     }
                 }
                 while (true);
-                intTimeDelay = 0.05D;
-                this.CommPauser(ref intTimeDelay);
+                this.CommPauser(0.05D);
                 RetStr = CalComm.ReadExisting();
                 RetStr = Strings.Trim(RetStr);
                 if (Strings.StrComp(RetStr, "FETC?", Microsoft.VisualBasic.CompareMethod.Binary) == 0)
@@ -394,12 +365,8 @@ namespace DTCalComm
                     commSTS_IEEE488 = 0;
                 }
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
-                string strError;
-                strError = Microsoft.VisualBasic.Information.Err().Description;
-                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
             }
 
             return commSTS_IEEE488;
@@ -429,8 +396,6 @@ namespace DTCalComm
         private int commLTR140(bool blnGetSetpoint)
         {
             int GetGen = default;
-            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
-
             try
             {
                 GetGen = 1;
@@ -463,16 +428,14 @@ namespace DTCalComm
                 CalComm.DiscardInBuffer();
                 CalComm.RtsEnable = false;
                 CalComm.DtrEnable = true;
-                double intTimeDelay = 0.1D;
-                this.CommPauser(ref intTimeDelay);
+                this.CommPauser(0.1D);
                 if (blnGetSetpoint)
                 {
                     CalComm.Write("S" + (char)13);
                     DetectedSecs = Microsoft.VisualBasic.DateAndTime.Timer;
                     do
                     {
-                        intTimeDelay = 0.05D;
-                        this.CommPauser(ref intTimeDelay);
+                        this.CommPauser(0.05D);
                         if ((CalComm.BytesToRead > 10))
                         {
                             break;
@@ -484,8 +447,7 @@ namespace DTCalComm
                         }
                     }
                     while (true);
-                    intTimeDelay = 0.1D;
-                    this.CommPauser(ref intTimeDelay);
+                    this.CommPauser(0.1D);
                     RetStr = CalComm.ReadExisting();
                     if ((RetStr.Length > 10))
                     {
@@ -509,8 +471,7 @@ namespace DTCalComm
                     DetectedSecs = Microsoft.VisualBasic.DateAndTime.Timer;
                     do
                     {
-                        intTimeDelay = 0.05D;
-                        this.CommPauser(ref intTimeDelay);
+                        this.CommPauser(0.05D);
                         if ((CalComm.BytesToRead > 8))
                         {
                             break;
@@ -522,8 +483,7 @@ namespace DTCalComm
                         }
                     }
                     while (true);
-                    intTimeDelay = 0.1D;
-                    this.CommPauser(ref intTimeDelay);
+                    this.CommPauser(0.1D);
                     RetStr = CalComm.ReadExisting();
 
                     if ((RetStr.Length > 8))
@@ -551,10 +511,8 @@ namespace DTCalComm
                     }
                 }
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
-                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
             }
 
             return GetGen;
@@ -572,8 +530,6 @@ namespace DTCalComm
         public int SetSetpoint()
         {
             int SetSetpoint = -1;
-            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
-
             try
             {
                 if (Strings.StrComp(GenDevice.CommPortName, CalComm.PortName, Microsoft.VisualBasic.CompareMethod.Binary) != 0)
@@ -625,13 +581,9 @@ namespace DTCalComm
                         }
                 }
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
-                string strError;
-                strError = Microsoft.VisualBasic.Information.Err().Description;
                 SetSetpoint = 2;
-                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
             }
 
             return SetSetpoint;
@@ -664,8 +616,7 @@ namespace DTCalComm
             }
 
             CalComm.Write("R2=" + Strings.Trim(TStr) + (char)13);
-            double intTimeDelay = 1.5D;
-            this.CommPauser(ref intTimeDelay);
+            this.CommPauser(1.5D);
             CalComm.DiscardInBuffer();
             SetGenThunderScientific2500 = 0;
             return SetGenThunderScientific2500;
@@ -695,8 +646,6 @@ namespace DTCalComm
         private int SetGenLTR140()
         {
             int SetGenLTR140 = default;
-            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
-
             try
             {
                 SetGenLTR140 = 1;
@@ -721,8 +670,7 @@ namespace DTCalComm
                 CalComm.DiscardInBuffer();
                 CalComm.RtsEnable = false; // clear command mode pin
                 CalComm.DtrEnable = true;
-                double intTimeDelay = 0.1D;
-                this.CommPauser(ref intTimeDelay);
+                this.CommPauser(0.1D);
                 string TStr;
                 TStr = Strings.Format(GenDevice.Setpoint1, "##0.00");
                 if (TStr.Contains(","))
@@ -731,18 +679,14 @@ namespace DTCalComm
                 }
 
                 CalComm.Write("S=" + TStr + (char)13);
-                intTimeDelay = 0.2D;
-                this.CommPauser(ref intTimeDelay);
+                this.CommPauser(0.2D);
 
                 CalComm.Write("S=" + TStr + (char)13);
-                intTimeDelay = 0.2D;
-                this.CommPauser(ref intTimeDelay);
+                this.CommPauser(0.2D);
                 SetGenLTR140 = 0;
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
-                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
             }
 
             return SetGenLTR140;
@@ -751,8 +695,6 @@ namespace DTCalComm
         public int GetSetpoint()
         {
             int GetSetpoint = -1;
-            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
-
             try
             {
                 GenDevice.CurrentVal = -9999f;
@@ -822,17 +764,15 @@ namespace DTCalComm
                         }
                 }
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
                 GetSetpoint = 2;
-                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
             }
 
             return GetSetpoint;
         }
 
-        private void CommPauser(ref double RestSeconds)
+        private void CommPauser(double RestSeconds)
         {
             double Start1;
             Start1 = Microsoft.VisualBasic.DateAndTime.Timer;
@@ -873,8 +813,6 @@ namespace DTCalComm
         {
             int TypeIndex;
             int dummy = -1;
-            Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
-
             try
             {
                 RefDevice.CurrentVal = -9999f;
@@ -960,11 +898,9 @@ namespace DTCalComm
                         }
                 }
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(ex);
                 dummy = 2;
-                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
             }
 
             return dummy;
