@@ -65,10 +65,10 @@ namespace DTCalComm
 
         private int commHart1502()
         {
-            int GetRefHart1502 = default;
+            int commHart1502 = default;
             try
             {
-                GetRefHart1502 = 1;
+                commHart1502 = 1;
                 if (CalComm.BaudRate != 2400 | !CalComm.IsOpen)
                 {
                     CalComm.Close();
@@ -81,17 +81,15 @@ namespace DTCalComm
 
                 if (!CalComm.IsOpen)
                 {
-                    GetRefHart1502 = 1;
-                    return GetRefHart1502;
+                    commHart1502 = 1;
+                    return commHart1502;
                 }
 
-                GetRefHart1502 = 2;
+                commHart1502 = 2;
                 CalComm.RtsEnable = true;
                 double DetectedSecs;
                 string RetStr;
-                string TestStr;
                 RetStr = "";
-                TestStr = "";
                 CalComm.DiscardInBuffer();
                 CalComm.Write("T" + (char)13);
                 DetectedSecs = Microsoft.VisualBasic.DateAndTime.Timer;
@@ -115,7 +113,7 @@ namespace DTCalComm
                 if ((RetStr.Length > 12))
                 {
                     RefDevice.CurrentVal = (float)(Microsoft.VisualBasic.Conversion.Val(Strings.Trim(RetStr.Substring(2))));
-                    GetRefHart1502 = 0;
+                    commHart1502 = 0;
                     if (RetStr.Contains("F"))
                     {
                         RefDevice.CurrentVal = (float)((RefDevice.CurrentVal - 32f) / 1.8);
@@ -131,16 +129,15 @@ namespace DTCalComm
             {
             }
 
-            return GetRefHart1502;
+            return commHart1502;
         }
 
         private int GetRefThunderScientific2500(bool blnGetSetpoint)
         {
             string StrIn;
-            int GetRef2500 = 1;
+            int GetRefThunderScientific2500 = 1;
             try
             {
-                int lenInput = 0;
                 if (Strings.StrComp(RefDevice.CommPortName, CalComm.PortName, Microsoft.VisualBasic.CompareMethod.Binary) != 0 | !CalComm.IsOpen | CalComm.BaudRate != 2400)
                 {
                     if (CalComm.IsOpen)
@@ -159,24 +156,23 @@ namespace DTCalComm
 
                 if (!CalComm.IsOpen)
                 {
-                    return GetRef2500;
+                    return GetRefThunderScientific2500;
                 }
 
-                GetRef2500 = 2;
+                GetRefThunderScientific2500 = 2;
                 CalComm.DiscardInBuffer();
                 CalComm.Write("?" + (char)13);
                 this.CommPauser(1.5D);
                 StrIn = CalComm.ReadExisting();
                 if ((StrIn.Length > 1))
                 {
-                    string dummy;
-                    dummy = ParseCSV(ref StrIn);
+                    ParseCSV(ref StrIn);
                     RefDevice.CurrentVal = (float)Microsoft.VisualBasic.Conversion.Val(ParseCSV(ref StrIn));
-                    dummy = ParseCSV(ref StrIn);
-                    dummy = ParseCSV(ref StrIn);
-                    dummy = ParseCSV(ref StrIn);
+                    ParseCSV(ref StrIn);
+                    ParseCSV(ref StrIn);
+                    ParseCSV(ref StrIn);
                     RefDevice.CurrentValTemp = (float)Microsoft.VisualBasic.Conversion.Val(ParseCSV(ref StrIn));
-                    dummy = ParseCSV(ref StrIn);
+                    ParseCSV(ref StrIn);
                 }
 
                 CalComm.Write("?SP" + (char)13);
@@ -184,21 +180,20 @@ namespace DTCalComm
                 StrIn = CalComm.ReadExisting();
                 if (Strings.StrComp(StrIn, "", Microsoft.VisualBasic.CompareMethod.Binary) != 0)
                 {
-                    string dummy;
-                    dummy = ParseCSV(ref StrIn);
+                    ParseCSV(ref StrIn);
                     GenDevice.CurrentSetpoint1 = Conversions.ToSingle(ParseCSV(ref StrIn));
-                    dummy = ParseCSV(ref StrIn);
+                    ParseCSV(ref StrIn);
                     GenDevice.CurrentSetpoint2 = Conversions.ToSingle(ParseCSV(ref StrIn));
-                    dummy = ParseCSV(ref StrIn);
+                    ParseCSV(ref StrIn);
                 }
 
-                GetRef2500 = 0;
+                GetRefThunderScientific2500 = 0;
             }
             catch (Exception)
             {
             }
 
-            return GetRef2500;
+            return GetRefThunderScientific2500;
         }
 
         /// <summary>
@@ -209,10 +204,8 @@ namespace DTCalComm
         private string ParseCSV(ref string InputString)
         {
             int p;
-            int lenInput;
             string RetVal;
             p = InputString.IndexOf(",");
-            lenInput = InputString.Length;
             if ((p < 0))
             {
                 RetVal = InputString;
@@ -229,10 +222,10 @@ namespace DTCalComm
 
         private int commSmartProbe()
         {
-            int GetRefSmartProbe = 1;
+            int commSmartProbe = 1;
             try
             {
-                GetRefSmartProbe = 1;
+                commSmartProbe = 1;
                 if (CalComm.BaudRate != 9600 | !CalComm.IsOpen)
                 {
                     CalComm.Close();
@@ -246,11 +239,11 @@ namespace DTCalComm
 
                 if (!CalComm.IsOpen)
                 {
-                    GetRefSmartProbe = 1;
-                    return GetRefSmartProbe;
+                    commSmartProbe = 1;
+                    return commSmartProbe;
                 }
 
-                GetRefSmartProbe = 2;
+                commSmartProbe = 2;
                 CalComm.RtsEnable = true;
                 CalComm.RtsEnable = true;
                 CalComm.DtrEnable = true;
@@ -283,30 +276,28 @@ namespace DTCalComm
                 if ((RetStr.Length > 10))
                 {
                     RefDevice.CurrentVal = (float)(Microsoft.VisualBasic.Conversion.Val(RetStr.Substring(4)));
-                    GetRefSmartProbe = 0;
+                    commSmartProbe = 0;
                 }
             }
             catch (Exception)
             {
             }
 
-            return GetRefSmartProbe;
+            return commSmartProbe;
         }
 
         private int commSTS_Stik()
         {
             int BaudRate;
-            int commSTS_IEEE488;
-            commSTS_IEEE488 = 1;
+            int commSTS_Stik;
+            commSTS_Stik = 1;
             try
             {
-                commSTS_IEEE488 = 1;
+                commSTS_Stik = 1;
                 BaudRate = 9600;
                 if (RefDevice.TypeIndex == 9)
                 {
-                    {
-                        BaudRate = 2400;
-                    }
+                    BaudRate = 2400;
                 }
 
                 if (CalComm.BaudRate != BaudRate | !CalComm.IsOpen)
@@ -322,11 +313,11 @@ namespace DTCalComm
 
                 if (!CalComm.IsOpen)
                 {
-                    commSTS_IEEE488 = 1;
-                    return commSTS_IEEE488;
+                    commSTS_Stik = 1;
+                    return commSTS_Stik;
                 }
 
-                commSTS_IEEE488 = 2;
+                commSTS_Stik = 2;
                 CalComm.RtsEnable = true;
                 CalComm.DtrEnable = false;
                 string RetStr;
@@ -362,43 +353,37 @@ namespace DTCalComm
                 if (RetStr.Length > 1)
                 {
                     RefDevice.CurrentVal = (float)(Microsoft.VisualBasic.Conversion.Val(Strings.Trim(RetStr)));
-                    commSTS_IEEE488 = 0;
+                    commSTS_Stik = 0;
                 }
             }
             catch (Exception)
             {
             }
 
-            return commSTS_IEEE488;
+            return commSTS_Stik;
         }
 
         private int commFluke8192(bool blnGetSetpoint)
         {
-            int GetGenHTR400;
-            GetGenHTR400 = commLTR140(blnGetSetpoint);
-            return GetGenHTR400;
+            return commLTR140(blnGetSetpoint);
         }
 
         private int commHartBath(bool blnGetSetpoint)
         {
-            int GetGenHTR400;
-            GetGenHTR400 = commLTR140(blnGetSetpoint);
-            return GetGenHTR400;
+            return commLTR140(blnGetSetpoint);
         }
 
         private int commHTR400(bool blnGetSetpoint)
         {
-            int commHTR400_Ret;
-            commHTR400_Ret = commLTR140(blnGetSetpoint);
-            return commHTR400_Ret;
+            return commLTR140(blnGetSetpoint);
         }
 
         private int commLTR140(bool blnGetSetpoint)
         {
-            int GetGen = default;
+            int commLTR140 = default;
             try
             {
-                GetGen = 1;
+                commLTR140 = 1;
                 if (CalComm.BaudRate != 2400 | !CalComm.IsOpen)
                 {
                     CalComm.Close();
@@ -413,16 +398,14 @@ namespace DTCalComm
                 CalComm.DtrEnable = true;
                 if (!CalComm.IsOpen)
                 {
-                    GetGen = 1;
-                    return GetGen;
+                    commLTR140 = 1;
+                    return commLTR140;
                 }
 
-                GetGen = 2;
+                commLTR140 = 2;
                 double DetectedSecs;
                 string RetStr;
                 string TestStr;
-                string TestPortName;
-                TestPortName = CalComm.PortName;
                 RetStr = "";
                 TestStr = "";
                 CalComm.DiscardInBuffer();
@@ -461,7 +444,7 @@ namespace DTCalComm
                             }
 
                             GenDevice.CurrentSetpoint1 = (float)Microsoft.VisualBasic.Conversion.Val(TestStr);
-                            GetGen = 0;
+                            commLTR140 = 0;
                         }
                     }
                 }
@@ -506,7 +489,7 @@ namespace DTCalComm
                                 RefDevice.CurrentVal = GenDevice.CurrentVal;
                             }
 
-                            GetGen = 0;
+                            commLTR140 = 0;
                         }
                     }
                 }
@@ -515,7 +498,7 @@ namespace DTCalComm
             {
             }
 
-            return GetGen;
+            return commLTR140;
         }
 
         /// <summary>Close the comm port</summary>
@@ -624,23 +607,17 @@ namespace DTCalComm
 
         private int SetGenFluke8192()
         {
-            int SetGenHTR400;
-            SetGenHTR400 = SetGenLTR140();
-            return SetGenHTR400;
+            return SetGenLTR140();
         }
 
         private int SetGenHartBath()
         {
-            int SetGenHTR400;
-            SetGenHTR400 = SetGenLTR140();
-            return SetGenHTR400;
+            return SetGenLTR140();
         }
 
         private int SetGenHTR400()
         {
-            int SetGenHTR400;
-            SetGenHTR400 = SetGenLTR140();
-            return SetGenHTR400;
+            return SetGenLTR140();
         }
 
         private int SetGenLTR140()
@@ -811,8 +788,7 @@ namespace DTCalComm
 
         public int GetReference()
         {
-            int TypeIndex;
-            int dummy = -1;
+            int GetReference = -1;
             try
             {
                 RefDevice.CurrentVal = -9999f;
@@ -826,48 +802,47 @@ namespace DTCalComm
                     CalComm.PortName = RefDevice.CommPortName;
                 }
 
-                TypeIndex = RefDevice.TypeIndex;
-                switch (TypeIndex)
+                switch (RefDevice.TypeIndex)
                 {
                     case 0:
                         {
-                            dummy = commHart1502();
+                            GetReference = commHart1502();
                             break;
                         }
 
                     case 1:
                         {
-                            dummy = commSmartProbe();
+                            GetReference = commSmartProbe();
                             break;
                         }
 
                     case 2:
                         {
-                            dummy = commLTR140(false);
+                            GetReference = commLTR140(false);
                             break;
                         }
 
                     case 3:
                         {
-                            dummy = commHTR400(false);
+                            GetReference = commHTR400(false);
                             break;
                         }
 
                     case 4:
                         {
-                            dummy = commFluke8192(false);
+                            GetReference = commFluke8192(false);
                             break;
                         }
 
                     case 5:
                         {
-                            dummy = commHartBath(false);
+                            GetReference = commHartBath(false);
                             break;
                         }
 
                     case 6:
                         {
-                            dummy = GetRefThunderScientific2500(false);
+                            GetReference = GetRefThunderScientific2500(false);
                             break;
                         }
 
@@ -875,13 +850,13 @@ namespace DTCalComm
                     case 8:
                     case 9:
                         {
-                            dummy = commSTS_Stik();
+                            GetReference = commSTS_Stik();
                             break;
                         }
 
                     case 10:
                         {
-                            dummy = 0;
+                            GetReference = 0;
                             RefDevice.CurrentVal = 0.0f;
                             break;
                         }
@@ -893,17 +868,17 @@ namespace DTCalComm
 
                     default:
                         {
-                            dummy = -1;
+                            GetReference = -1;
                             break;
                         }
                 }
             }
             catch (Exception)
             {
-                dummy = 2;
+                GetReference = 2;
             }
 
-            return dummy;
+            return GetReference;
         }
 
         public void GetRefDevDataType()
