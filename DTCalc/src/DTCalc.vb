@@ -128,42 +128,42 @@ Partial Public Class DTCalc
         ' Any runtime error in this function, or in a called calculation without its own handler,
         ' jumps to L2 and returns 1 (failed).
         On Error GoTo L2
-        Dim JMC As Integer = 0
+        Dim RetVal As Integer = 0
         'Init common outgoing variable
         sngValAverage = Single.NaN
         sngValMaximum = Single.NaN
         sngValMinimum = Single.NaN
         dtMaximumAt = #1/1/2006#
         dtMinimumAt = #1/1/2006#
-        ' A CalcType outside 0 to 15 runs no calculation, leaves JMC at 0 and still computes
+        ' A CalcType outside 0 to 15 runs no calculation, leaves RetVal at 0 and still computes
         ' statistics on sngVal.
         Select Case CalcType
             Case 0 To 4
-                JMC = CalcLethality(CalcType)
+                RetVal = CalcLethality(CalcType)
             Case 5
-                JMC = CalcMKT()
+                RetVal = CalcMKT()
             Case 6
-                JMC = CalcDewPoint()
+                RetVal = CalcDewPoint()
             Case 7
-                JMC = CalcSteamTemp()
+                RetVal = CalcSteamTemp()
             Case 8
-                JMC = CalcTempSetpointDeviation()
+                RetVal = CalcTempSetpointDeviation()
             Case 9
-                JMC = CalcTempLoggerDifference()
+                RetVal = CalcTempLoggerDifference()
             Case 10
-                JMC = CalcDifferentialPressure()
+                RetVal = CalcDifferentialPressure()
             Case 11
-                JMC = CalcGuagePressure()
+                RetVal = CalcGuagePressure()
             Case 12
-                JMC = CalcSteamPressure()
+                RetVal = CalcSteamPressure()
             Case 13
-                JMC = CalcSteamSaturationPercent()
+                RetVal = CalcSteamSaturationPercent()
             Case 14, 15
-                JMC = CalcConveyorSpeed(CalcType)
+                RetVal = CalcConveyorSpeed(CalcType)
         End Select
 
         'Do we have a valid result
-        If JMC = 0 Then
+        If RetVal = 0 Then
             'check that output has data and matches with input
             If sngVal.Count = dtDate.Count Then
                 'if the result of calculation is an array, calculate Min/Max etc.
@@ -210,8 +210,8 @@ Partial Public Class DTCalc
             End If
         End If
 L2:
-        If Err.Number <> 0 Then JMC = 1
-        Return JMC
+        If Err.Number <> 0 Then RetVal = 1
+        Return RetVal
     End Function
 
     ''' <summary>
@@ -253,7 +253,7 @@ L2:
         ' Types 0 to 4 share this routine. Slot 0 is Tx, 1 is Z, 2 is the threshold, 3 is the
         ' timebase in seconds (1 or 60), 4 is the scientific-notation flag and 5 is the
         ' trapezoidal flag. Values are in °C.
-        Dim JMC As Integer = 1                  'holds the calculations return status
+        Dim RetVal As Integer = 1                  'holds the calculations return status
         Dim TL As Single                        'Holds the thershold Temperature Limit
         Dim X As Single                         'Holds the calculated Lethality value
         Dim c As Integer                        'Holds the loop counter.
@@ -335,9 +335,9 @@ L2:
         TypeOrEnabledChanged = False                                            'unit or type or enabledChanged.
         strUnitOfMeasure = CalcTypes(CalcType).strUnits                         'Set the units in use 
         blnOutputUnitEqualsInputUnit = False
-        JMC = 0                                                                 ' OK
+        RetVal = 0                                                                 ' OK
 
-        Return JMC                                                              'Return the return code
+        Return RetVal                                                              'Return the return code
     End Function
 
     ''' <summary>
@@ -349,7 +349,7 @@ L2:
         ' Setting 0 is the activation energy in kJ/mol and setting 1 is the lower limit in Kelvin.
         ' R is 0.0083144 kJ/(mol·K), so the units cancel against dH in kJ/mol. Rows dated on or
         ' before 1/1/2006, NaN rows and rows whose Kelvin value is below TZERO are skipped.
-        Dim JMC As Integer = 1
+        Dim RetVal As Integer = 1
         'Set temp fields
         Dim DH As Single = CalcTypes(5).sngValSettings(0)
         ' dH is negated so every exponent is negative. Because both dH and the log of the mean are
@@ -384,13 +384,13 @@ L2:
             YSum /= TSUM
             YSum = Math.Log(YSum)
             FinalValue = DH / R / YSum - 273
-            JMC = 0
+            RetVal = 0
             blnOutputUnitEqualsInputUnit = True
         Else
             'result not calculated
         End If
 
-        Return JMC
+        Return RetVal
     End Function
 
     ''' <summary>
@@ -399,8 +399,8 @@ L2:
     ''' is the length and setting 2 selects per minute (0) or per second.
     ''' </summary>
     Private Function CalcConveyorSpeed(ByVal CalcType As Integer) As Integer
-        Dim JMC As Integer = 1
-        Dim intta As Single
+        Dim RetVal As Integer = 1
+        Dim sngElapsed As Single
         Dim FC As Integer
         Dim OriginDate As DateTime = dtDate(0)
         Dim DestinationDate As DateTime
@@ -417,29 +417,29 @@ L2:
 
         'DestinationDate is the most recent measurement time
         DestinationDate = dtDate(FC)
-        'intta is the time difference in seconds from one reading to another
-        intta = CSingle(DateDiff(DateInterval.Second, OriginDate, DestinationDate))
+        'sngElapsed is the time difference in seconds from one reading to another
+        sngElapsed = CSingle(DateDiff(DateInterval.Second, OriginDate, DestinationDate))
 
         ' DateDiff counts whole seconds, so a span under one second gives a speed of 0 instead of
         ' a division by zero.
-        If intta < 1 Then
+        If sngElapsed < 1 Then
             FinalValue = 0
         Else
             ' Setting 2 equal to 0 means per minute, so the seconds are converted to minutes. For
             ' example, length 50 over 120 s gives 25 per minute, or about 0.417 per second when
             ' setting 2 is 1.
             If CalcTypes(CalcType).sngValSettings(2) = 0 Then
-                intta /= 60
+                sngElapsed /= 60
             End If
 
             'sngValSettings(0) contains the length of the conveyor
-            FinalValue = CalcTypes(CalcType).sngValSettings(0) / intta
+            FinalValue = CalcTypes(CalcType).sngValSettings(0) / sngElapsed
         End If
 
         ' The function returns 0 whenever it completes, including when the speed is forced to 0.
-        JMC = 0
+        RetVal = 0
         blnOutputUnitEqualsInputUnit = False
-        Return JMC
+        Return RetVal
 
     End Function
 
@@ -449,7 +449,7 @@ L2:
     ''' <returns>Integer returns: 0 = All OK  [1 = Failed ` 2 = Invalid DataCols]</returns>
     ''' <remarks></remarks>
     Private Function CalcSteamTemp() As Integer
-        Dim JMC As Integer = 1
+        Dim RetVal As Integer = 1
         On Error GoTo L0
         Dim X As Single
         Dim c As Integer
@@ -474,7 +474,7 @@ L2:
         Next
         Return 0
 L0:
-        Return JMC
+        Return RetVal
     End Function
 
     ''' <summary>
@@ -483,7 +483,7 @@ L0:
     ''' <returns>Integer returns: 0 = All OK  [1 = Failed ` 2 = Invalid DataCols]</returns>
     ''' <remarks></remarks>
     Private Function CalcSteamPressure() As Integer
-        Dim JMC As Integer = 1
+        Dim RetVal As Integer = 1
         On Error GoTo L0
         Dim P0 As Single
         Dim c As Integer
@@ -506,18 +506,18 @@ L0:
         Next
         Return 0
 L0:
-        Return JMC
+        Return RetVal
     End Function
 
     Private Function CalcSteamSaturationPercent() As Integer
         ' sngVal is the measured pressure in psi and sngRefVal1 the reference temperature, and
         ' both must be as long as dtDate. Setting 1 is the lowest reference temperature in °C and
         ' setting 2 is the cap on the percentage.
-        Dim JMC As Integer = 1
+        Dim RetVal As Integer = 1
         On Error GoTo L0
         Dim PSteamMeasured As Single
-        Dim PSteamSaturated As Single
         Dim TSteamSaturated As Single
+        Dim PSteamSaturated As Single
         Dim c As Integer
         Dim XX As Single
 
@@ -533,20 +533,20 @@ L0:
                     'are we under our limit for the %
                     sngOutVal(c) = Single.NaN
                 Else
-                    ' TSteamSaturated receives the saturation pressure in psi for the reference
-                    ' temperature, computed the same way as in CalcSteamPressure.
-                    PSteamSaturated = sngRefVal1(c)
+                    ' The saturation pressure in psi for the reference temperature, computed the same
+                    ' way as in CalcSteamPressure.
+                    TSteamSaturated = sngRefVal1(c)
                     ' per ISO 17665-1:2006; section 6.1.2 b
-                    If PSteamSaturated < 50 Then PSteamSaturated = 50
-                    If PSteamSaturated > 160 Then PSteamSaturated = 160
-                    XX = -3892.7 / (PSteamSaturated + 230.593) + 9.48654
-                    TSteamSaturated = 145.0377 * Math.Exp(XX) 'convert to PSI
-                    If TSteamSaturated < 0.01 Then TSteamSaturated = 0.01
-                    If TSteamSaturated > 100 Then TSteamSaturated = 100
+                    If TSteamSaturated < 50 Then TSteamSaturated = 50
+                    If TSteamSaturated > 160 Then TSteamSaturated = 160
+                    XX = -3892.7 / (TSteamSaturated + 230.593) + 9.48654
+                    PSteamSaturated = 145.0377 * Math.Exp(XX) 'convert to PSI
+                    If PSteamSaturated < 0.01 Then PSteamSaturated = 0.01
+                    If PSteamSaturated > 100 Then PSteamSaturated = 100
                     ' The measured pressure as a percentage of saturation, floored at 0 and capped
                     ' at setting 2. For example, a reference of 121 gives about 29.72 psi
                     ' saturation, and a measured 27 psi gives about 90.8 %.
-                    FinalValue = 100 * sngVal(c) / TSteamSaturated
+                    FinalValue = 100 * sngVal(c) / PSteamSaturated
                     If FinalValue < 0 Then FinalValue = 0
                     If FinalValue > CalcTypes(13).sngValSettings(2) Then FinalValue = CalcTypes(13).sngValSettings(2)
                     sngOutVal(c) = FinalValue
@@ -557,7 +557,7 @@ L0:
         Next
         Return 0
 L0:
-        Return JMC
+        Return RetVal
     End Function
 
     ''' <summary>
@@ -569,7 +569,7 @@ L0:
         ' Output is input minus reference for each row, for example 121.5 - 121.1 = 0.4. A NaN on
         ' either side gives NaN, and sngRefVal1 must be as long as dtDate. Output columns are
         ' forced on at every run, whatever was saved.
-        Dim JMC As Integer = 1
+        Dim RetVal As Integer = 1
         CalcTypes(9).blnShowOutputCols = True           'force this to "TRUE"
         On Error GoTo L0
         Dim c As Integer
@@ -583,7 +583,7 @@ L0:
         Next
         Return 0
 L0:
-        Return JMC
+        Return RetVal
     End Function
 
     ''' <summary>
@@ -594,7 +594,7 @@ L0:
     Private Function CalcDifferentialPressure() As Integer
         ' sngRefVal1 must be as long as dtDate. Unlike types 8, 9 and 11, the saved show-output
         ' flag is left as it is.
-        Dim JMC As Integer = 1
+        Dim RetVal As Integer = 1
         On Error GoTo L0
         Dim c As Integer
         For c = 0 To dtDate.Count - 1
@@ -607,7 +607,7 @@ L0:
         Next
         Return 0
 L0:
-        Return JMC
+        Return RetVal
     End Function
 
     ''' <summary>
@@ -618,7 +618,7 @@ L0:
     Private Function CalcTempSetpointDeviation() As Integer
         ' sngRefVal is kept in °C. For example, a reading of 122.0 against the default 121.1 gives
         ' 0.9.
-        Dim JMC As Integer = 1
+        Dim RetVal As Integer = 1
         CalcTypes(8).blnShowOutputCols = True           'force this to "TRUE"
         On Error GoTo L0
         Dim c As Integer
@@ -632,7 +632,7 @@ L0:
         Next
         Return 0
 L0:
-        Return JMC
+        Return RetVal
     End Function
 
     ''' <summary>
@@ -643,7 +643,7 @@ L0:
     Private Function CalcGuagePressure() As Integer
         ' The fixed reference is subtracted from each reading, for example 29.69 - 14.69 = 15.0. A
         ' NaN reference turns every row into NaN.
-        Dim JMC As Integer = 1
+        Dim RetVal As Integer = 1
         CalcTypes(11).blnShowOutputCols = True           'force this to "TRUE"
         On Error GoTo L0
         Dim c As Integer
@@ -657,7 +657,7 @@ L0:
         Next
         Return 0
 L0:
-        Return JMC
+        Return RetVal
     End Function
 
     ''' <summary>
@@ -666,7 +666,7 @@ L0:
     ''' <returns>Integer returns: 0 = All OK  [1 = Failed ` 2 = Invalid DataCols]</returns>
     ''' <remarks></remarks>
     Private Function CalcDewPoint() As Integer
-        Dim JMC As Integer = 1
+        Dim RetVal As Integer = 1
         On Error GoTo L0
         blnOutputUnitEqualsInputUnit = False        'force this to "FALSE"
         CalcTypes(6).blnShowOutputCols = True       'force this to "TRUE"
@@ -701,7 +701,7 @@ L0:
 L0:
         Errtxt = Err.Description
 
-        Return JMC
+        Return RetVal
     End Function
 
 
@@ -835,7 +835,7 @@ L0:
         ' Must run before any calculation or configuration. Defaults are set first, then each type
         ' is read from the Calculations table or inserted from defaults, and only then are
         ' settings parsed. This order lets database values override the defaults.
-        Dim JMC As Integer = 0
+        Dim RetVal As Integer = 0
         Dim MyCalc As Integer
         Dim RetBool As Boolean
         On Error GoTo L0
@@ -1155,24 +1155,24 @@ L0:
         If NumOfCalcs > 14 Then
             ' Both conveyor slots get the same defaults. "50|0|0" means length 50, unit index 0
             ' (Feet) and per minute.
-            For S2Cnt As Integer = 14 To 15
-                CalcTypes(S2Cnt).strDescription = "Conveyor Speed"
-                CalcTypes(S2Cnt).strDescriptionShort = "Speed"
-                CalcTypes(S2Cnt).strUnits = ""
-                CalcTypes(S2Cnt).blnIsEnabled = False
-                CalcTypes(S2Cnt).blnHasFinalValue = True
-                CalcTypes(S2Cnt).intInputArrayCols = 1
-                CalcTypes(S2Cnt).intOutputArrayCols = 0
-                CalcTypes(S2Cnt).intDataTypeCol1 = 1
-                CalcTypes(S2Cnt).intDataTypeCol2 = -1
-                CalcTypes(S2Cnt).strSettings = "50|0|0"
-                CalcTypes(S2Cnt).blnShowOutputCols = False
-                CalcTypes(S2Cnt).blnOutputReplacesInputCol = False
-                CalcTypes(S2Cnt).blnSummaryIsValid = False
-                CalcTypes(S2Cnt).intOutputDataType = -1
-                CalcTypes(S2Cnt).blnDescriptAddUnit = False
-                CalcTypes(S2Cnt).blnIsLethality = False
-            Next S2Cnt
+            For ConveyorCalcIDX As Integer = 14 To 15
+                CalcTypes(ConveyorCalcIDX).strDescription = "Conveyor Speed"
+                CalcTypes(ConveyorCalcIDX).strDescriptionShort = "Speed"
+                CalcTypes(ConveyorCalcIDX).strUnits = ""
+                CalcTypes(ConveyorCalcIDX).blnIsEnabled = False
+                CalcTypes(ConveyorCalcIDX).blnHasFinalValue = True
+                CalcTypes(ConveyorCalcIDX).intInputArrayCols = 1
+                CalcTypes(ConveyorCalcIDX).intOutputArrayCols = 0
+                CalcTypes(ConveyorCalcIDX).intDataTypeCol1 = 1
+                CalcTypes(ConveyorCalcIDX).intDataTypeCol2 = -1
+                CalcTypes(ConveyorCalcIDX).strSettings = "50|0|0"
+                CalcTypes(ConveyorCalcIDX).blnShowOutputCols = False
+                CalcTypes(ConveyorCalcIDX).blnOutputReplacesInputCol = False
+                CalcTypes(ConveyorCalcIDX).blnSummaryIsValid = False
+                CalcTypes(ConveyorCalcIDX).intOutputDataType = -1
+                CalcTypes(ConveyorCalcIDX).blnDescriptAddUnit = False
+                CalcTypes(ConveyorCalcIDX).blnIsLethality = False
+            Next ConveyorCalcIDX
         End If
 
         FinalValue = -1
@@ -1221,12 +1221,12 @@ L0:
             UpdateConveyorUnitsAndCommentFinal(15)
         End If
 
-        Return JMC
+        Return RetVal
 L0:
         Dim strError As String = Err.Description
         Resume Next
-        JMC = 1
-        Return JMC
+        RetVal = 1
+        Return RetVal
 
     End Function
 
@@ -1793,7 +1793,7 @@ L0:
     Private Function AddNewCalc(ByVal CalcType As Integer) As Boolean
         ' Inserts one row from the current in-memory values and closes the connection again. Units
         ' is NChar(16), so stored units come back padded with spaces.
-        Dim JMC As Boolean = False
+        Dim RetVal As Boolean = False
         Dim ControlTable As String = GetControl(CalcType, True, "")
 
         'Update the control string
@@ -1823,7 +1823,7 @@ L0:
                 DTCalcSetupConnect.Close()
             End If
         End Try
-        Return JMC
+        Return RetVal
 
     End Function
 
@@ -2186,7 +2186,7 @@ L0:
     ''' <summary>
     ''' Wired to the trapezoidal checkbox. It only refreshes sngL_Z from the Z field.
     ''' </summary>
-    Private Sub chkZis10Base_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkUseTrapezoidal.CheckedChanged
+    Private Sub chkUseTrapezoidal_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkUseTrapezoidal.CheckedChanged
         If Me.Tag = "INIT" Then Exit Sub
         sngL_Z = CSingle(txtL_Z.Text)
 
