@@ -254,14 +254,11 @@ L2:
         ' timebase in seconds (1 or 60), 4 is the scientific-notation flag and 5 is the
         ' trapezoidal flag. Values are in °C.
         Dim RetVal As Integer = 1                  'holds the calculations return status
-        Dim TL As Single                        'Holds the thershold Temperature Limit
         Dim X As Single                         'Holds the calculated Lethality value
         Dim c As Integer                        'Holds the loop counter.
         Dim PrevTime As DateTime                'Holds most recent time
-        Dim CurrTime As DateTime                'Holds the current time
         Dim MS As Single                        'Holds the seconds between the two points
         Dim TP As Single                        'Holds the current temperature
-        Dim TN As Single                        'Holds the next temperature
         Dim TPP As Single                       'Holds the previous temperature
 
         sngL_TX = CalcTypes(CalcType).sngValSettings(0)             'Set Tx 
@@ -418,7 +415,7 @@ L2:
         'DestinationDate is the most recent measurement time
         DestinationDate = dtDate(FC)
         'sngElapsed is the time difference in seconds from one reading to another
-        sngElapsed = CSingle(DateDiff(DateInterval.Second, OriginDate, DestinationDate))
+        sngElapsed = DateDiff(DateInterval.Second, OriginDate, DestinationDate)
 
         ' DateDiff counts whole seconds, so a span under one second gives a speed of 0 instead of
         ' a division by zero.
@@ -515,7 +512,6 @@ L0:
         ' setting 2 is the cap on the percentage.
         Dim RetVal As Integer = 1
         On Error GoTo L0
-        Dim PSteamMeasured As Single
         Dim TSteamSaturated As Single
         Dim PSteamSaturated As Single
         Dim c As Integer
@@ -673,7 +669,6 @@ L0:
         FinalValue = -100.0!                        'Low values for no valid RH% or T
         Dim VPAir As Double                         'Vapor Pressure of Air
         Dim VPAirSat As Double                      'Vapor Pressure of Saturated air
-        Dim Errtxt As String
         Dim c As Integer
         For c = 0 To dtDate.Count - 1
             ' -100 marks rows without a usable temperature or humidity.
@@ -699,8 +694,6 @@ L0:
         Next
         Return 0
 L0:
-        Errtxt = Err.Description
-
         Return RetVal
     End Function
 
@@ -837,7 +830,6 @@ L0:
         ' settings parsed. This order lets database values override the defaults.
         Dim RetVal As Integer = 0
         Dim MyCalc As Integer
-        Dim RetBool As Boolean
         On Error GoTo L0
         ReDim CalcTypes(NumOfCalcs)
 
@@ -1186,7 +1178,7 @@ L0:
         For MyCalc = 0 To NumOfCalcs
             'If there is an SQL Setting available, use it.
             If GetstrSettingsFromCalcsDB(MyCalc) <> True Then
-                RetBool = AddNewCalc(MyCalc)
+                AddNewCalc(MyCalc)
             End If
 
             'Parse Settings into single values
@@ -1223,7 +1215,6 @@ L0:
 
         Return RetVal
 L0:
-        Dim strError As String = Err.Description
         Resume Next
         RetVal = 1
         Return RetVal
@@ -1462,7 +1453,7 @@ L0:
             CalcTypes(CurrentCalcType).sngValSettings(0) = CSingle(txtConveyLength.Text)
             ' Stores the combo index: 0 Feet, 1 Inches, 2 Meters, 3 Centimeters.
             ' UpdateConveyorUnitsAndCommentFinal relies on this order.
-            CalcTypes(CurrentCalcType).sngValSettings(1) = CSingle(cmbConveyorLengthUnit.SelectedIndex)
+            CalcTypes(CurrentCalcType).sngValSettings(1) = cmbConveyorLengthUnit.SelectedIndex
             If rbConveyorPerMinute.Checked Then
                 CalcTypes(CurrentCalcType).sngValSettings(2) = 0
             Else
@@ -1604,7 +1595,7 @@ L0:
                 PanelDewPoint.Left = 2
                 txtReportComment.ReadOnly = False
                 Me.Text = CalcTypes(CalcType).strDescription & " " & strTranslateCalculation
-                If CalcTypes(6).sngValSettings(0) = 1 Then
+                If CalcTypes(CalcType).sngValSettings(0) = 1 Then
                     chkDewPointIncludeInSummary.Checked = True
                 Else
                     chkDewPointIncludeInSummary.Checked = False
@@ -1614,7 +1605,7 @@ L0:
                 Me.Text = CalcTypes(CalcType).strDescription & " " & strTranslateCalculation
                 PanelSteam.Top = 2
                 PanelSteam.Left = 2
-                If CalcTypes(7).sngValSettings(0) = 1 Then
+                If CalcTypes(CalcType).sngValSettings(0) = 1 Then
                     chkSteamWithSummary.Checked = True
                 Else
                     chkSteamWithSummary.Checked = False
@@ -1627,15 +1618,15 @@ L0:
                 Me.Text = CalcTypes(CalcType).strDescription & " " & strTranslateCalculation
                 PanelTSetpoint.Top = 2
                 PanelTSetpoint.Left = 2
-                If CalcTypes(8).sngValSettings(0) = 1 Then
+                If CalcTypes(CalcType).sngValSettings(0) = 1 Then
                     chkTSetpointSummary.Checked = True
                 Else
                     chkTSetpointSummary.Checked = False
                 End If
                 If blnDisplayDegF Then
-                    txtTSetpoint.Text = (1.8 * CalcTypes(8).sngRefVal + 32).ToString
+                    txtTSetpoint.Text = (1.8 * CalcTypes(CalcType).sngRefVal + 32).ToString
                 Else
-                    txtTSetpoint.Text = CalcTypes(8).sngRefVal.ToString
+                    txtTSetpoint.Text = CalcTypes(CalcType).sngRefVal.ToString
                 End If
                 If strTempUnits <> "" Then lblTSetpointUnit.Text = strTempUnits
                 txtReportComment.ReadOnly = False
@@ -1645,7 +1636,7 @@ L0:
                 Me.Text = CalcTypes(CalcType).strDescription & " " & strTranslateCalculation
                 PanelTempDiff.Top = 2
                 PanelTempDiff.Left = 2
-                If CalcTypes(9).sngValSettings(0) = 1 Then
+                If CalcTypes(CalcType).sngValSettings(0) = 1 Then
                     chkTempDiffWithSummary.Checked = True
                 Else
                     chkTempDiffWithSummary.Checked = False
@@ -1656,7 +1647,7 @@ L0:
                 Me.Text = CalcTypes(CalcType).strDescription & " " & strTranslateCalculation
                 PanelDiffPressure.Top = 2
                 PanelDiffPressure.Left = 2
-                If CalcTypes(10).sngValSettings(0) = 1 Then
+                If CalcTypes(CalcType).sngValSettings(0) = 1 Then
                     chkDiffPRessureInSummary.Checked = True
                 Else
                     chkDiffPRessureInSummary.Checked = False
@@ -1665,8 +1656,8 @@ L0:
                 Me.Text = CalcTypes(CalcType).strDescription & " " & strTranslateCalculation
                 PanelGuagePSI.Top = 2
                 PanelGuagePSI.Left = 2
-                txtGaugeRefPSI.Text = CalcTypes(11).sngRefVal.ToString
-                If CalcTypes(11).sngValSettings(0) = 1 Then
+                txtGaugeRefPSI.Text = CalcTypes(CalcType).sngRefVal.ToString
+                If CalcTypes(CalcType).sngValSettings(0) = 1 Then
                     chkGuagePSIWithSummary.Checked = True
                 Else
                     chkGuagePSIWithSummary.Checked = False
@@ -1675,7 +1666,7 @@ L0:
                 Me.Text = CalcTypes(CalcType).strDescription & " " & strTranslateCalculation
                 PanelSteam.Top = 2
                 PanelSteam.Left = 2
-                If CalcTypes(12).sngValSettings(0) = 1 Then
+                If CalcTypes(CalcType).sngValSettings(0) = 1 Then
                     chkSteamWithSummary.Checked = True
                 Else
                     chkSteamWithSummary.Checked = False
@@ -1688,19 +1679,19 @@ L0:
                 'The DB is always in °C, but the UI may be in °F 
                 'The saved temperature must be in °C units.
                 'We save in °C, but maybe convert for display.
-                sngTempHold = CalcTypes(CalcType).sngValSettings(1).ToString
+                sngTempHold = CalcTypes(CalcType).sngValSettings(1)
                 If blnDisplayDegF Then
                     txtSatSTeamLowTLim.Text = (sngTempHold * 1.8 + 32).ToString
                 Else
                     txtSatSTeamLowTLim.Text = sngTempHold.ToString
                 End If
                 If strTempUnits <> "" Then lblSatSteamPcntTempUnit.Text = strTempUnits
-                txtSatSTeamMaxPcntLim.Text = CalcTypes(13).sngValSettings(2).ToString
+                txtSatSTeamMaxPcntLim.Text = CalcTypes(CalcType).sngValSettings(2).ToString
 
                 Me.Text = CalcTypes(CalcType).strDescription & " " & strTranslateCalculation
                 PanelSatSteamPcnt.Top = 2
                 PanelSatSteamPcnt.Left = 2
-                If CalcTypes(13).sngValSettings(0) = 1 Then
+                If CalcTypes(CalcType).sngValSettings(0) = 1 Then
                     chkSatSteamPCntWithSummary.Checked = True
                 Else
                     chkSatSteamPCntWithSummary.Checked = False
@@ -1713,7 +1704,7 @@ L0:
                 PanelConveySpeed.Top = 2
                 PanelConveySpeed.Left = 2
                 txtConveyLength.Text = CalcTypes(CalcType).sngValSettings(0).ToString
-                cmbConveyorLengthUnit.SelectedIndex = (CalcTypes(CalcType).sngValSettings(1).ToString)
+                cmbConveyorLengthUnit.SelectedIndex = CalcTypes(CalcType).sngValSettings(1)
                 If CalcTypes(CalcType).sngValSettings(2) = 0 Then
                     rbConveyorPerSecond.Checked = False
                     rbConveyorPerMinute.Checked = True
@@ -1749,12 +1740,10 @@ L0:
         ' Settings.
         On Error GoTo L0
         Dim strTemp As String = ""
-        Dim StrPCT As String
         Select Case blnSet
             Case True
                 strTemp = CalcTypes(CalcType).sngRefVal.ToString.Trim & "|"                    'Reference value
                 strTemp = strTemp & CalcTypes(CalcType).strReportComment.Trim & "|"            'report comment
-                StrPCT = ""
                 If CalcTypes(CalcType).blnShowOutputCols Then
                     strTemp = strTemp & "1"        'Put "1" with the "Show Output Columns"
                 Else
