@@ -258,8 +258,8 @@ L2:
         Dim c As Integer                        'Holds the loop counter.
         Dim PrevTime As DateTime                'Holds most recent time
         Dim MS As Single                        'Holds the seconds between the two points
-        Dim TP As Single                        'Holds the current temperature
-        Dim TPP As Single                       'Holds the previous temperature
+        Dim TP As Single                        'Holds the temperature factor of the last row above threshold
+        Dim TPP As Single                       'Holds the lethality that the current row adds
 
         sngL_TX = CalcTypes(CalcType).sngValSettings(0)             'Set Tx 
         sngL_Z = CalcTypes(CalcType).sngValSettings(1)              'Set temperature gradation
